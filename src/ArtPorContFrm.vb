@@ -31,7 +31,7 @@ Public Class ArtPorContFrm
     ''' it.
     ''' </summary>
     Private Sub ArtPorContFrm_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Closed
-        File.Delete(("My Documents\DATA_PROD1.XML"))
+        File.Delete(("My Documents/DATA_PROD1.XML"))
     End Sub
 
 End Class

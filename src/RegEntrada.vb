@@ -670,9 +670,9 @@ Partial Public Class RegEntrada
     ''' </summary>
     Private Sub RegEntrada_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        strPathData = "My Documents\DATA_PROD.XML"
+        strPathData = "My Documents/DATA_PROD.XML"
 
-        strPathArticulos = "My Documents\ARTICULOS_PROD.XML"
+        strPathArticulos = "My Documents/ARTICULOS_PROD.XML"
 
         DatosXML = New ArchivosXML(strPathData, strPathArticulos)
 
@@ -814,11 +814,11 @@ Partial Public Class RegEntrada
         ds.Tables.Add(LocalDataTable)
 
         Cont = 0
-        If File.Exists("My Documents\DATA_PROD.XML") Then
+        If File.Exists("My Documents/DATA_PROD.XML") Then
 
             Dim rows As DataRowCollection
             rows = My_DataSet.Tables("ROW").Rows
-            CargarDatosProd("My Documents\DATA_PROD.XML")
+            CargarDatosProd("My Documents/DATA_PROD.XML")
 
             ' An item counts as counted when any of its codes, main or alternate, appears in
             ' the saved counts.

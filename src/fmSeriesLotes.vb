@@ -179,10 +179,10 @@ Partial Public Class fmSeriesLotes
     Public Function ValidaDiscretos() As Boolean
         Dim Clave As String
         Dim Filtro As String
-        If System.IO.File.Exists("My Documents\DATA_PROD.XML") = True Then
+        If System.IO.File.Exists("My Documents/DATA_PROD.XML") = True Then
             Dim Custs As DataRow
             ValidaDiscretos = False
-            CargarDatosProd("My Documents\DATA_PROD.XML")
+            CargarDatosProd("My Documents/DATA_PROD.XML")
             Try
                 ' Apostrophes are doubled so the text stays one literal, e.g. AB'1 becomes
                 ' 'AB''1'.
