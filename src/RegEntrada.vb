@@ -841,7 +841,6 @@ Partial Public Class RegEntrada
                 mySource = New BindingSource
                 mySource.DataSource = LocalDataTable
                 ArtPorCont.DataGrid1.DataSource = mySource
-                mySource.ResetBindings(False)
                 ArtPorCont.ShowDialog()
 
             Else
@@ -865,7 +864,6 @@ Partial Public Class RegEntrada
             mySource.DataSource = LocalDataTable
 
             ArtPorCont.DataGrid1.DataSource = mySource
-            mySource.ResetBindings(False)
             ArtPorCont.ShowDialog()
 
             TextBox1.Focus()
