@@ -113,7 +113,7 @@ Public Class ArchivosXML
                 ' must be filled in before this call.
                 newRgstEnt.SetAttribute("SEGUIMIENTO", fmSeriesLotes.eSeguimiento.Text)
                 newRgstEnt.SetAttribute("SERIE_LOTE", fmSeriesLotes.eLoteSerie.Text)
-                newRgstEnt.SetAttribute("FECHA_CADUCIDAD", fmSeriesLotes.dtpFecha.Text)
+                newRgstEnt.SetAttribute("FECHA_CADUCIDAD", If(fmSeriesLotes.eSeguimiento.Text = "L", fmSeriesLotes.dtpFecha.Value.ToShortDateString(), ""))
 
                 doc.Save(strPathData)
             End If
