@@ -62,7 +62,7 @@ Partial Public Class fmSeriesLotes
         Me.lblFecha.Font = New System.Drawing.Font("Tahoma", 10.0!, System.Drawing.FontStyle.Bold)
         Me.lblFecha.Location = New System.Drawing.Point(21, 109)
         Me.lblFecha.Name = "lblFecha"
-        Me.lblFecha.Size = New System.Drawing.Size(199, 14)
+        Me.lblFecha.Size = New System.Drawing.Size(199, 17)
         Me.lblFecha.Text = "Fecha:"
         '
         'lblLoteSerie
@@ -70,7 +70,7 @@ Partial Public Class fmSeriesLotes
         Me.lblLoteSerie.Font = New System.Drawing.Font("Tahoma", 10.0!, System.Drawing.FontStyle.Bold)
         Me.lblLoteSerie.Location = New System.Drawing.Point(21, 48)
         Me.lblLoteSerie.Name = "lblLoteSerie"
-        Me.lblLoteSerie.Size = New System.Drawing.Size(199, 14)
+        Me.lblLoteSerie.Size = New System.Drawing.Size(199, 17)
         Me.lblLoteSerie.Text = "No de serie: "
         '
         'eLoteSerie
