@@ -330,6 +330,7 @@ Partial Public Class RegEntrada
             fmSeriesLotes.Text = "Números de lotes"
             fmSeriesLotes.lblLoteSerie.Text = "Lote: "
             fmSeriesLotes.lblFecha.Text = "Fecha de caducidad: "
+            fmSeriesLotes.lblFecha.Visible = True
             fmSeriesLotes.eLoteSerie.Text = ""
             fmSeriesLotes.dtpFecha.Visible = True
             fmSeriesLotes.btnAceptar.Location = New Point(50, 185)
