@@ -156,8 +156,9 @@ Partial Public Class RegEntrada
                         End If
 
                         If Seguimiento = "N" Then
-                            ' Clears the tracking type the shared dialog may still hold from
-                            ' an earlier serial or lot item.
+                            ' Clears the serial or lot and the tracking type the shared dialog
+                            ' may still hold from an earlier serial or lot item.
+                            VerificaLotes(NEWClave)
                             fmSeriesLotes.eSeguimiento.Text = ""
                             Registra_nodo(NEWClave, Unidades)
                         End If
@@ -1042,6 +1043,7 @@ Partial Public Class RegEntrada
                     End If
 
                     If Seguimiento = "N" Then
+                        VerificaLotes(NEWClave)
                         fmSeriesLotes.eSeguimiento.Text = ""
                         Registra_nodo(NEWClave, Unidades)
                     End If
