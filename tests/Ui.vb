@@ -105,7 +105,7 @@ Public Module Ui
                                 [step](top)
                             End Sub)
         ElseIf top.Modal Then
-            Unanswered.Add(top.Text & " " & Messages.LastOrDefault())
+            Unanswered.Add(If(text Is Nothing, top.Text, text.GetValue(top)))
             top.DialogResult = DialogResult.Cancel
         End If
     End Sub
