@@ -26,13 +26,14 @@ Public Module Ui
     Private ReadOnly Work As New BlockingCollection(Of Action)
     Private ReadOnly Pending As New Queue(Of Action(Of Form))
     Private ReadOnly Unanswered As New List(Of String)
+    Private ReadOnly Thrown As New List(Of Exception)
     Private ReadOnly Seen As New HashSet(Of Form)
     Private UiThread As Thread
     Private Posted As Boolean
 
     ''' <summary>
-    ''' Runs body on the UI thread in a new working folder, and fails when it throws, leaves a
-    ''' window unanswered or takes over 30 s.
+    ''' Runs body on the UI thread in a new working folder, and fails when it or a step throws,
+    ''' when it leaves a window unanswered or takes over 30 s.
     ''' </summary>
     Public Sub Run(ByVal body As Action)
         If UiThread Is Nothing Then
@@ -58,11 +59,13 @@ Public Module Ui
                          Messages.Clear()
                          Pending.Clear()
                          Unanswered.Clear()
+                         Thrown.Clear()
                          Seen.Clear()
                          Posted = False
                          timer.Start()
                          body()
                          Assert.Empty(Unanswered)
+                         Assert.Empty(Thrown)
                      Catch ex As Exception
                          failure = ExceptionDispatchInfo.Capture(ex)
                      End Try
@@ -97,12 +100,17 @@ Public Module Ui
         If text IsNot Nothing Then Messages.Add(text.GetValue(top))
         If Pending.Count > 0 Then
             ' Posted, not run in the tick: Mono fires no tick of a timer whose tick is still running,
-            ' so a window that the step opens would go unanswered.
+            ' so a window that the step opens would go unanswered. What the step throws is kept, as
+            ' BeginInvoke would drop it.
             Dim [step] As Action(Of Form) = Pending.Dequeue()
             Posted = True
             top.BeginInvoke(Sub()
                                 Posted = False
-                                [step](top)
+                                Try
+                                    [step](top)
+                                Catch ex As Exception
+                                    Thrown.Add(ex)
+                                End Try
                             End Sub)
         ElseIf top.Modal Then
             Unanswered.Add(If(text Is Nothing, top.Text, text.GetValue(top)))
