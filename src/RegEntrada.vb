@@ -819,7 +819,7 @@ Partial Public Class RegEntrada
         If File.Exists("My Documents/DATA_PROD.XML") Then
 
             Dim rows As DataRowCollection
-            rows = My_DataSet.Tables("ROW").Rows
+            rows = My_DataTable.Rows
             CargarDatosProd("My Documents/DATA_PROD.XML")
 
             ' An item counts as counted when any of its codes, main or alternate, appears in
@@ -852,7 +852,7 @@ Partial Public Class RegEntrada
 
         Else
             Dim rows As DataRowCollection
-            rows = My_DataSet.Tables("ROW").Rows
+            rows = My_DataTable.Rows
 
             For Each dr As DataRow In rows
                 drNew = LocalDataTable.NewRow

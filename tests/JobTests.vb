@@ -10,9 +10,13 @@ Public Class JobTests
     <Fact>
     Public Sub StartAsksForTheCatalogueAndTerminarEndsTheProgram()
         Run(Sub()
-                Answer(Reply(DialogResult.Cancel), Reply(DialogResult.OK), Enter("TextBox1", "A1"), Reply(DialogResult.OK), Sub(f) Click(f, "Button3"))
+                Dim claves As New List(Of String)
+                ' Without the catalogue no code is found and no item is listed.
+                Answer(Reply(DialogResult.Cancel), Reply(DialogResult.OK), Enter("TextBox1", "A1"), Reply(DialogResult.OK),
+                       Sub(f) Click(f, "Button1"), Listed(claves), Sub(f) Click(f, "Button3"))
                 GetType(RegEntrada).Assembly.GetType("CapturaProd.My.MyApplication").GetMethod("Main", BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, {New String() {}})
                 Assert.Equal({"El Catálogo no fue cargado.", "La Clave del artículo no se encuentra en el catálogo. "}, Messages.Skip(1))
+                Assert.Empty(claves)
                 Assert.Empty(Entradas())
             End Sub)
     End Sub
