@@ -1004,7 +1004,7 @@ Partial Public Class RegEntrada
                 End If
                 ' Runs before the tracking checks because it sets Seguimiento and Unidades. d2
                 ' was read first, so it keeps the quantity as typed.
-                Verifica(NEWClave, no_existe, Unidades, False)
+                If Not Verifica(NEWClave, no_existe, Unidades, False) Then Exit Sub
                 If Seguimiento = "S" And d2 < 1 Then
                     MessageBox.Show("Las unidades deben ser un número entero para artículos con número de serie.", "Producción", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
                     Exit Sub
