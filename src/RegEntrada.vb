@@ -160,7 +160,7 @@ Partial Public Class RegEntrada
                             ' may still hold from an earlier serial or lot item.
                             VerificaLotes(NEWClave)
                             fmSeriesLotes.eSeguimiento.Text = ""
-                            Registra_nodo(NEWClave, Unidades)
+                            Registra_nodo(NEWClave, If(gModo = "QR", CDbl(gCant), Unidades))
                         End If
                     End If
                     ' Restores the quantity of 1, since Verifica may have left a factor in the

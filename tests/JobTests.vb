@@ -111,11 +111,12 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub QrScanOfALotItemRecordsItsFieldsWithoutTheDialog()
+    Public Sub QrScanRecordsItsQuantityAndALotWithoutTheDialog()
         Run(Sub()
                 Dim main As RegEntrada = Start(DialogResult.OK)
                 Enter("TextBox1", "L1|000250|LOTE9|311227").Invoke(main)
-                Assert.Equal({"L1=2.5 LOTE9 31/12/2027"}, Entradas())
+                Enter("TextBox1", "A1|000300|SINLOTE|311227").Invoke(main)
+                Assert.Equal({"L1=2.5 LOTE9 31/12/2027", "A1=3"}, Entradas())
                 main.Close()
             End Sub)
     End Sub
