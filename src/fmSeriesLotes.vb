@@ -173,8 +173,8 @@ Partial Public Class fmSeriesLotes
     End Sub
 
     ''' <summary>
-    ''' Returns True only when the file exists and the first row whose SERIE_LOTE equals the entered
-    ''' text has a CLAVE equal to eClave.Text. The file is reread on every call.
+    ''' Returns True only when the file exists and holds a row whose SERIE_LOTE equals the entered
+    ''' text and whose CLAVE equals eClave.Text. The file is reread on every call.
     ''' </summary>
     Public Function ValidaDiscretos() As Boolean
         Dim Clave As String
@@ -186,7 +186,7 @@ Partial Public Class fmSeriesLotes
             Try
                 ' Apostrophes are doubled so the text stays one literal, e.g. AB'1 becomes
                 ' 'AB''1'.
-                Filtro = "SERIE_LOTE = '" & eLoteSerie.Text.Replace("'", "''") & "'"
+                Filtro = "SERIE_LOTE = '" & eLoteSerie.Text.Replace("'", "''") & "' AND CLAVE = '" & eClave.Text.Replace("'", "''") & "'"
                 ' With no matching row, indexing (0) throws. The empty Catch turns that into
                 ' False, so a new serial passes.
                 Custs = Me.DATASET_DATA.Tables("ENTRADA").Select(Filtro)(0)

@@ -77,6 +77,8 @@ Public Class JobTests
     <Fact>
     Public Sub SerialItemAsksOneNewSerialPerUnit()
         Run(Sub()
+                ' A lot X1 of another item, counted before, hides no repeated serial X1.
+                IO.File.WriteAllText("My Documents/DATA_PROD.XML", "<DATA><ENTRADAS><ENTRADA CLAVE='L1' UNIDADES='1' SERIE_LOTE='X1'/></ENTRADAS></DATA>")
                 Dim main As RegEntrada = Start(DialogResult.OK)
                 Click(main, "Button2")
                 Enter("TextBox1", "S1").Invoke(main)
@@ -86,7 +88,7 @@ Public Class JobTests
                 ' An untracked item counted next keeps no serial.
                 Enter("TextBox1", "A1").Invoke(main)
                 Enter("TextBox2", "1").Invoke(main)
-                Assert.Equal({"S1=1 X1", "S1=1 X2", "A1=1"}, Entradas())
+                Assert.Equal({"L1=1 X1", "S1=1 X1", "S1=1 X2", "A1=1"}, Entradas())
                 Assert.Equal({"Debe indicar el número de serie. ", "Esta serie ya se encuentra registrada, indique otra serie."}, Messages.Skip(1))
                 main.Close()
             End Sub)
