@@ -16,6 +16,7 @@ Public Class ArchivosXML
         If File.Exists(strPathData) = True Then
             File.Delete(strPathData)
         End If
+        salida = True
 
         Return salida
     End Function
@@ -116,6 +117,7 @@ Public Class ArchivosXML
                 newRgstEnt.SetAttribute("FECHA_CADUCIDAD", If(fmSeriesLotes.eSeguimiento.Text = "L", fmSeriesLotes.dtpFecha.Value.ToShortDateString(), ""))
 
                 doc.Save(strPathData)
+                salida = True
             End If
         Next cont
 

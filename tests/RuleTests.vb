@@ -30,7 +30,7 @@ Public Class RuleTests
                 Dim datos As New ArchivosXML("My Documents/DATA_PROD.XML", "")
                 Dim claves As New List(Of String)
                 ' An entry with an empty code counts no item through its empty alternate codes.
-                datos.EscribeDataEnt("", "", 1, "", "", "")
+                Assert.True(datos.EscribeDataEnt("", "", 1, "", "", ""))
                 Answer(Listed(claves))
                 Click(main, "Button1")
                 Assert.Equal({"A1", "S1", "L1"}, claves)
