@@ -700,23 +700,24 @@ Partial Public Class RegEntrada
     Public Sub CargarDatos()
         Try
             ' Read in an xml doc.
-            Dim FStream As New FileStream(strPathArticulos, FileMode.Open)
-            ' Load the stream into the xml reader
-            Dim myXmlReader As New XmlTextReader(FStream)
-            ' With no resolver, external DTDs or entities referenced by the file are not
-            ' fetched.
-            myXmlReader.XmlResolver = Nothing
+            Using FStream As New FileStream(strPathArticulos, FileMode.Open)
+                ' Load the stream into the xml reader
+                Dim myXmlReader As New XmlTextReader(FStream)
+                ' With no resolver, external DTDs or entities referenced by the file are not
+                ' fetched.
+                myXmlReader.XmlResolver = Nothing
 
-            'CLEAR DATASET
-            My_DataSet.Clear()
-            ' Reset drops the old tables and schema so ReadXml infers them again from the
-            ' file.
-            My_DataSet.Reset()
+                'CLEAR DATASET
+                My_DataSet.Clear()
+                ' Reset drops the old tables and schema so ReadXml infers them again from the
+                ' file.
+                My_DataSet.Reset()
 
-            'CARGA EL DATASET
-            My_DataSet.ReadXml(myXmlReader)
-            ' Close the reader
-            myXmlReader.Close()
+                'CARGA EL DATASET
+                My_DataSet.ReadXml(myXmlReader)
+                ' Close the reader
+                myXmlReader.Close()
+            End Using
 
             'CLEAR DATATABLE
             My_DataTable.Clear()
@@ -744,20 +745,21 @@ Partial Public Class RegEntrada
     Public Sub CargarDatosProd(ByVal strPathDatosProd As String)
         Try
             ' Read in an xml doc.
-            Dim FStream As New FileStream(strPathDatosProd, FileMode.Open)
-            ' Load the stream into the xml reader
-            Dim myXmlReader As New XmlTextReader(FStream)
-            myXmlReader.XmlResolver = Nothing
+            Using FStream As New FileStream(strPathDatosProd, FileMode.Open)
+                ' Load the stream into the xml reader
+                Dim myXmlReader As New XmlTextReader(FStream)
+                myXmlReader.XmlResolver = Nothing
 
-            'CLEAR DATASET
-            DATASET_DATA.Clear()
-            ' Reset drops the previous schema so the counts file defines the tables afresh.
-            DATASET_DATA.Reset()
+                'CLEAR DATASET
+                DATASET_DATA.Clear()
+                ' Reset drops the previous schema so the counts file defines the tables afresh.
+                DATASET_DATA.Reset()
 
-            'CARGA EL DATASET
-            DATASET_DATA.ReadXml(myXmlReader)
-            ' Close the reader
-            myXmlReader.Close()
+                'CARGA EL DATASET
+                DATASET_DATA.ReadXml(myXmlReader)
+                ' Close the reader
+                myXmlReader.Close()
+            End Using
 
             'CLEAR DATATABLE
             tableData.Clear()

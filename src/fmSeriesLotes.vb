@@ -64,14 +64,15 @@ Partial Public Class fmSeriesLotes
     ''' </summary>
     Public Sub CargarDatosProd(ByVal strPathDatosProd As String)
         Try
-            Dim F As New System.IO.FileStream(strPathDatosProd, IO.FileMode.Open)
-            Dim objXmlReader As New Xml.XmlTextReader(F)
-            DATASET_DATA.Clear()
-            ' Reset drops tables and schema as well, so ReadXml rebuilds them from the file on
-            ' each call.
-            DATASET_DATA.Reset()
-            DATASET_DATA.ReadXml(objXmlReader)
-            objXmlReader.Close()
+            Using F As New System.IO.FileStream(strPathDatosProd, IO.FileMode.Open)
+                Dim objXmlReader As New Xml.XmlTextReader(F)
+                DATASET_DATA.Clear()
+                ' Reset drops tables and schema as well, so ReadXml rebuilds them from the file on
+                ' each call.
+                DATASET_DATA.Reset()
+                DATASET_DATA.ReadXml(objXmlReader)
+                objXmlReader.Close()
+            End Using
             tableData.Clear()
             tableData.Constraints.Clear()
             tableData = DATASET_DATA.Tables("ENTRADA")
