@@ -43,9 +43,9 @@ Partial Public Class fmSeriesLotes
             dtpFecha.Text = ""
         End If
 
-        ' And evaluates both sides, so the data file is read even in lot mode. Only a duplicate
-        ' serial keeps the form open, with the field cleared for another entry.
-        If ValidaDiscretos() = True And eSeguimiento.Text = "S" Then
+        ' Only serials are checked against the data file: a duplicate serial keeps the form open,
+        ' with the field cleared for another entry.
+        If eSeguimiento.Text = "S" AndAlso ValidaDiscretos() = True Then
             eLoteSerie.Text = ""
             eLoteSerie.Focus()
         Else
