@@ -96,7 +96,8 @@ Partial Public Class RegEntrada
                 NEWClave = TextBox1.Text
                 ' Read before Verifica, which can rewrite TextBox2 with the unit factor of an
                 ' alternate code. d1 holds the quantity as entered and Unidades holds it after
-                ' the lookup. A serial-tracked item is refused if either is below 1.
+                ' the lookup. A serial-tracked item is refused if either is below 1, or if
+                ' Unidades is not a whole number.
                 Dim d1 As Double = 1 * TextBox2.Text
 
                 ' Verifica sets Seguimiento from the matched catalog row, so it has to run
@@ -113,7 +114,7 @@ Partial Public Class RegEntrada
                     If Seguimiento = "S" And d1 < 1 Then
                         MessageBox.Show("Las unidades deben ser un número entero para artículos con número de serie.", "Producción", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
                         Exit Sub
-                    ElseIf Seguimiento = "S" And Unidades < 1 Then
+                    ElseIf Seguimiento = "S" And (Unidades < 1 Or Int(Unidades) <> Unidades) Then
                         MessageBox.Show("Las unidades deben ser un número entero para artículos con número de serie.", "Producción", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
                         Exit Sub
                     Else
@@ -1010,7 +1011,7 @@ Partial Public Class RegEntrada
                 If Seguimiento = "S" And d2 < 1 Then
                     MessageBox.Show("Las unidades deben ser un número entero para artículos con número de serie.", "Producción", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
                     Exit Sub
-                ElseIf Seguimiento = "S" And Unidades < 1 Then
+                ElseIf Seguimiento = "S" And (Unidades < 1 Or Int(Unidades) <> Unidades) Then
                     MessageBox.Show("Las unidades deben ser un número entero para artículos con número de serie.", "Producción", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
                     Exit Sub
                 Else
