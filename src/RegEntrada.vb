@@ -66,9 +66,8 @@ Partial Public Class RegEntrada
     End Sub
 
     Private Sub TextBox1_KeyDown_1(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox1.KeyDown
-        Dim no_existe As String = ""
         Dim NEWClave As String
-        Dim ClavePrincipal As String
+        Dim ClavePrincipal As String = ""
         Dim Unidades As Double
 
         If e.KeyData = Keys.Enter Then
@@ -102,7 +101,7 @@ Partial Public Class RegEntrada
 
                 ' Verifica sets Seguimiento from the matched catalog row, so it has to run
                 ' before any of the tracking branches below.
-                If Verifica(NEWClave, no_existe, Unidades, True) Then
+                If Verifica(NEWClave, ClavePrincipal, Unidades, True) Then
 
                     ' Read again because Verifica may have replaced the text with a factor or
                     ' with a value confirmed in UnidadesFrm.
@@ -990,9 +989,8 @@ Partial Public Class RegEntrada
     ''' </summary>
     Private Sub TextBox2_KeyDown_1(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox2.KeyDown
         FmUnidades = New UnidadesFrm
-        Dim no_existe As String = ""
         Dim NEWClave As String
-        Dim ClavePrincipal As String
+        Dim ClavePrincipal As String = ""
         Dim Unidades As Double
 
         If e.KeyData = Keys.Enter Then
@@ -1007,7 +1005,7 @@ Partial Public Class RegEntrada
                 End If
                 ' Runs before the tracking checks because it sets Seguimiento and Unidades. d2
                 ' was read first, so it keeps the quantity as typed.
-                If Not Verifica(NEWClave, no_existe, Unidades, False) Then Exit Sub
+                If Not Verifica(NEWClave, ClavePrincipal, Unidades, False) Then Exit Sub
                 If Seguimiento = "S" And d2 < 1 Then
                     MessageBox.Show("Las unidades deben ser un número entero para artículos con número de serie.", "Producción", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
                     Exit Sub
