@@ -209,7 +209,6 @@ Partial Public Class RegEntrada
         Dim Contador As Integer
         Dim Cont As Double
         Dim bandera As Boolean
-        Dim NEWTextBox1 As String
         Dim i As Integer
         Dim Linea As String
 
