@@ -354,11 +354,11 @@ Partial Public Class RegEntrada
     ''' </summary>
     Private Function Verifica(ByVal CLAVE As String, ByRef ClavePrincipal As String, ByRef Unidades As Double, ByVal MostrarDialog As Boolean) As Boolean
 
-        Dim u2 As Double
+        Dim U2 As Double
         Dim U1 As Double
         Dim Encontrado As Boolean
-        Dim sibe As Boolean
-        Dim si1, si2, Si3, si4, si5 As Boolean
+        Dim siPrin As Boolean
+        Dim si1, si2, si3, si4, si5 As Boolean
         Dim UNIDADESiniciales As Double
         Dim Cantidad As Double
 
@@ -367,10 +367,10 @@ Partial Public Class RegEntrada
         Dim UnidadesFrm1 As New UnidadesFrm
         si1 = False
         si2 = False
-        Si3 = False
+        si3 = False
         si4 = False
         si5 = False
-        sibe = False
+        siPrin = False
 
         ' Quotes are doubled so a code containing an apostrophe stays a valid DataTable filter
         ' literal.
@@ -400,13 +400,13 @@ Partial Public Class RegEntrada
             ' A match on the main code keeps the quantity currently in TextBox2.
             UNIDADESiniciales = (TextBox2.Text)
             Unidades = UNIDADESiniciales
-            sibe = True
+            siPrin = True
             Encontrado = True
         Catch ex As Exception
-            sibe = False
+            siPrin = False
         End Try
 
-        If sibe = False Then
+        If siPrin = False Then
 
             Try
                 'Verifica en la columna 1
@@ -451,22 +451,22 @@ Partial Public Class RegEntrada
                 Try
                     'Verifica en la columna 2
                     MyRow = My_DataSet.Tables("ROW").Select("C2 =" & CLAVE)(0)
-                    u2 = MyRow("U2")
+                    U2 = MyRow("U2")
                     ClavePrincipal = MyRow("CLAVE_ARTICULO").ToString
                     Seguimiento = MyRow("SEGUIMIENTO").ToString
-                    If u2 > 1 Then
+                    If U2 > 1 Then
                         MostrarDialog = True
                     End If
-                    If u2 > 0 Then
+                    If U2 > 0 Then
 
                         If MostrarDialog Then
-                            Cantidad = (u2) * TextBox2.Text
+                            Cantidad = (U2) * TextBox2.Text
                             UnidadesFrm1.TextBox2.Text = Cantidad.ToString
                             UnidadesFrm1.ShowDialog()
-                            u2 = UnidadesFrm1.TextBox2.Text
+                            U2 = UnidadesFrm1.TextBox2.Text
                         End If
-                        TextBox2.Text = CStr(u2)
-                        Unidades = u2
+                        TextBox2.Text = CStr(U2)
+                        Unidades = U2
                     Else
                         Unidades = 1
                     End If
@@ -485,35 +485,35 @@ Partial Public Class RegEntrada
                     Try
                         'Verifica en la columna 3
                         MyRow = My_DataSet.Tables("ROW").Select("C3 =" & CLAVE)(0)
-                        Dim U33 As Double
-                        U33 = MyRow("U3")
+                        Dim U3 As Double
+                        U3 = MyRow("U3")
                         ClavePrincipal = MyRow("CLAVE_ARTICULO").ToString
                         Seguimiento = MyRow("SEGUIMIENTO").ToString
-                        If U33 > 1 Then
+                        If U3 > 1 Then
                             MostrarDialog = True
                         End If
-                        If U33 > 0 Then
+                        If U3 > 0 Then
 
                             If MostrarDialog Then
-                                Cantidad = (U33) * TextBox2.Text
+                                Cantidad = (U3) * TextBox2.Text
                                 UnidadesFrm1.TextBox2.Text = Cantidad.ToString
                                 UnidadesFrm1.ShowDialog()
-                                U33 = UnidadesFrm1.TextBox2.Text
+                                U3 = UnidadesFrm1.TextBox2.Text
                             End If
-                            TextBox2.Text = CStr(U33)
-                            Unidades = U33
+                            TextBox2.Text = CStr(U3)
+                            Unidades = U3
                         Else
                             Unidades = 1
                         End If
                         TextBox2.Text = Unidades.ToString
-                        Si3 = True
+                        si3 = True
                         Encontrado = True
                     Catch ex As Exception
 
-                        Si3 = False
+                        si3 = False
                     End Try
 
-                    If Si3 = False Then
+                    If si3 = False Then
 
 
                         Try
@@ -592,7 +592,7 @@ Partial Public Class RegEntrada
 
         ' No lookup matched, so focus returns to the code field with its text selected for
         ' rescanning.
-        If (si4 Or Si3 Or si2 Or sibe Or si1 Or si5) = False Then
+        If (si4 Or si3 Or si2 Or siPrin Or si1 Or si5) = False Then
 
             TextBox2.Focus()
             Me.TextBox2.SelectAll()
