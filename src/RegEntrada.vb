@@ -906,10 +906,10 @@ Partial Public Class RegEntrada
 
         Dim ExistePrin As Boolean = False
         Dim dr As DataRow                                       'declaramos una variable dr como objeto de la clase DataRow
-        Dim pue1, pue2, pue3, pue4, pue5 As Boolean
+        Dim Existe1, Existe2, Existe3, Existe4, Existe5 As Boolean
         Dim PK As String
         Dim SQL As String                                       'declaramos una variable de nombre SQL de tipo String
-        pue1 = False : pue2 = False : pue3 = False : pue4 = False : pue5 = False
+        Existe1 = False : Existe2 = False : Existe3 = False : Existe4 = False : Existe5 = False
         If ClaPrin <> "" Then
             Try
                 SQL = "CLAVE = '" & Replace(ClaPrin, "'", "''") & "'"       'asignamos a la variable SQL un encabezado que servira para hacer una consulta al dataset ya cargado
@@ -926,56 +926,56 @@ Partial Public Class RegEntrada
                 SQL = "CLAVE = '" & Replace(Clave1, "'", "''") & "'"
                 dr = DATASET_DATA.Tables("ENTRADA").Select(SQL)(0)
                 PK = dr("CLAVE").ToString()
-                pue1 = True
+                Existe1 = True
             Catch ex As Exception
-                pue1 = False
+                Existe1 = False
             End Try
         End If
 
-        If Clave2 <> "" AndAlso pue1 = False Then
+        If Clave2 <> "" AndAlso Existe1 = False Then
             Try
                 SQL = "CLAVE = '" & Replace(Clave2, "'", "''") & "'"
                 dr = DATASET_DATA.Tables("ENTRADA").Select(SQL)(0)
                 PK = dr("CLAVE")
-                pue2 = True
+                Existe2 = True
             Catch ex As Exception
-                pue2 = False
+                Existe2 = False
             End Try
         End If
 
-        If Clave3 <> "" AndAlso pue2 = False Then
+        If Clave3 <> "" AndAlso Existe2 = False Then
             Try
                 SQL = "CLAVE = '" & Replace(Clave3, "'", "''") & "'"
                 dr = DATASET_DATA.Tables("ENTRADA").Select(SQL)(0)
                 PK = dr("CLAVE")
-                pue3 = True
+                Existe3 = True
             Catch ex As Exception
-                pue3 = False
+                Existe3 = False
             End Try
         End If
 
-        If Clave4 <> "" AndAlso pue3 = False Then
+        If Clave4 <> "" AndAlso Existe3 = False Then
             Try
                 SQL = "CLAVE = '" & Replace(Clave4, "'", "''") & "'"
                 dr = DATASET_DATA.Tables("ENTRADA").Select(SQL)(0)
                 PK = dr("CLAVE")
-                pue4 = True
+                Existe4 = True
             Catch ex As Exception
-                pue4 = False
+                Existe4 = False
             End Try
         End If
 
-        If Clave5 <> "" AndAlso pue4 = False Then
+        If Clave5 <> "" AndAlso Existe4 = False Then
             Try
                 SQL = "CLAVE = '" & Replace(Clave5, "'", "''") & "'"
                 dr = DATASET_DATA.Tables("ENTRADA").Select(SQL)(0)
                 PK = dr("CLAVE")
-                pue5 = True
+                Existe5 = True
             Catch ex As Exception
-                pue5 = False
+                Existe5 = False
             End Try
         End If
-        If (ExistePrin = False And pue1 = False And pue2 = False And pue3 = False And pue4 = False And pue5 = False) Then
+        If (ExistePrin = False And Existe1 = False And Existe2 = False And Existe3 = False And Existe4 = False And Existe5 = False) Then
             Return False
         Else : Return True
         End If
