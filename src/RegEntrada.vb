@@ -907,14 +907,12 @@ Partial Public Class RegEntrada
         Dim ExistePrin As Boolean = False
         Dim dr As DataRow                                       'declaramos una variable dr como objeto de la clase DataRow
         Dim Existe1, Existe2, Existe3, Existe4, Existe5 As Boolean
-        Dim PK As String
         Dim SQL As String                                       'declaramos una variable de nombre SQL de tipo String
         Existe1 = False : Existe2 = False : Existe3 = False : Existe4 = False : Existe5 = False
         If ClaPrin <> "" Then
             Try
                 SQL = "CLAVE = '" & Replace(ClaPrin, "'", "''") & "'"       'asignamos a la variable SQL un encabezado que servira para hacer una consulta al dataset ya cargado
                 dr = DATASET_DATA.Tables("ENTRADA").Select(SQL)(0)                'hacemos la consulta de la clave principal y la asignamos al objeto DataRow con el nombre de "dr"
-                PK = dr("CLAVE").ToString()                                'asignamos a la variable PK la clave principal de los articulos existentes
                 ExistePrin = True
             Catch ex As Exception
                 ExistePrin = False
@@ -925,7 +923,6 @@ Partial Public Class RegEntrada
             Try
                 SQL = "CLAVE = '" & Replace(Clave1, "'", "''") & "'"
                 dr = DATASET_DATA.Tables("ENTRADA").Select(SQL)(0)
-                PK = dr("CLAVE").ToString()
                 Existe1 = True
             Catch ex As Exception
                 Existe1 = False
@@ -936,7 +933,6 @@ Partial Public Class RegEntrada
             Try
                 SQL = "CLAVE = '" & Replace(Clave2, "'", "''") & "'"
                 dr = DATASET_DATA.Tables("ENTRADA").Select(SQL)(0)
-                PK = dr("CLAVE")
                 Existe2 = True
             Catch ex As Exception
                 Existe2 = False
@@ -947,7 +943,6 @@ Partial Public Class RegEntrada
             Try
                 SQL = "CLAVE = '" & Replace(Clave3, "'", "''") & "'"
                 dr = DATASET_DATA.Tables("ENTRADA").Select(SQL)(0)
-                PK = dr("CLAVE")
                 Existe3 = True
             Catch ex As Exception
                 Existe3 = False
@@ -958,7 +953,6 @@ Partial Public Class RegEntrada
             Try
                 SQL = "CLAVE = '" & Replace(Clave4, "'", "''") & "'"
                 dr = DATASET_DATA.Tables("ENTRADA").Select(SQL)(0)
-                PK = dr("CLAVE")
                 Existe4 = True
             Catch ex As Exception
                 Existe4 = False
@@ -969,7 +963,6 @@ Partial Public Class RegEntrada
             Try
                 SQL = "CLAVE = '" & Replace(Clave5, "'", "''") & "'"
                 dr = DATASET_DATA.Tables("ENTRADA").Select(SQL)(0)
-                PK = dr("CLAVE")
                 Existe5 = True
             Catch ex As Exception
                 Existe5 = False
