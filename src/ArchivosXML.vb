@@ -66,7 +66,7 @@ Public Class ArchivosXML
         Return False
     End Function
 
-    Public Function EscribeDataEnt(ByRef mensaje As String, ByRef strclave As String, ByRef dblUnidades As Double, ByRef dblLocalizacion As String, ByRef dblConteo As String, ByRef dblResponsable As String) As Boolean
+    Public Function EscribeDataEnt(ByRef mensaje As String, ByRef strclave As String, ByRef dblUnidades As Double, ByRef strLocalizacion As String, ByRef strConteo As String, ByRef strResponsable As String) As Boolean
         Dim doc As XmlDocument
         Dim salida As Boolean
         Dim cont As Integer
@@ -104,9 +104,9 @@ Public Class ArchivosXML
 
                 newRgstEnt.SetAttribute("CLAVE", strclave)
                 newRgstEnt.SetAttribute("UNIDADES", dblUnidades.ToString())
-                newRgstEnt.SetAttribute("LOCALIZACION", dblLocalizacion.ToString())
-                newRgstEnt.SetAttribute("CONTEO", dblConteo.ToString())
-                newRgstEnt.SetAttribute("RESPONSABLE", dblResponsable.ToString())
+                newRgstEnt.SetAttribute("LOCALIZACION", strLocalizacion.ToString())
+                newRgstEnt.SetAttribute("CONTEO", strConteo.ToString())
+                newRgstEnt.SetAttribute("RESPONSABLE", strResponsable.ToString())
                 ' The timestamp uses the device's current culture format.
                 newRgstEnt.SetAttribute("FECHAHORA", Now.ToString())
 
