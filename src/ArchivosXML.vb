@@ -37,7 +37,7 @@ Public Class ArchivosXML
 
         Dim root As XmlElement = doc.DocumentElement
         ' A catalogue with any other root reports every code as not found.
-        If (root.Name.ToString() <> "DATAPACKET") Then
+        If (root.Name <> "DATAPACKET") Then
             Return False
         End If
 
@@ -53,7 +53,7 @@ Public Class ArchivosXML
                     Dim nodo1 As XmlNode = nl1(cont2)
                     ' Every row under ROWDATA must carry a CLAVE_ARTICULO attribute. The match is
                     ' exact and case-sensitive.
-                    cla = nodo1.Attributes("CLAVE_ARTICULO").Value.ToString()
+                    cla = nodo1.Attributes("CLAVE_ARTICULO").Value
 
                     If cla = clave Then
                         Return True
@@ -85,7 +85,7 @@ Public Class ArchivosXML
         doc = New XmlDocument()
         doc.Load(strPathData)
         Dim root As XmlElement = doc.DocumentElement
-        If (root.Name.ToString() <> "DATA") Then
+        If (root.Name <> "DATA") Then
             mensaje = "El archivo Data tiene errores."
             Return False
         End If
@@ -104,9 +104,9 @@ Public Class ArchivosXML
 
                 newRgstEnt.SetAttribute("CLAVE", strclave)
                 newRgstEnt.SetAttribute("UNIDADES", dblUnidades.ToString())
-                newRgstEnt.SetAttribute("LOCALIZACION", strLocalizacion.ToString())
-                newRgstEnt.SetAttribute("CONTEO", strConteo.ToString())
-                newRgstEnt.SetAttribute("RESPONSABLE", strResponsable.ToString())
+                newRgstEnt.SetAttribute("LOCALIZACION", strLocalizacion)
+                newRgstEnt.SetAttribute("CONTEO", strConteo)
+                newRgstEnt.SetAttribute("RESPONSABLE", strResponsable)
                 ' The timestamp uses the device's current culture format.
                 newRgstEnt.SetAttribute("FECHAHORA", Now.ToString())
 
