@@ -12,7 +12,7 @@ Partial Public Class fmSeriesLotes
     ''' The mode comes only from lblLoteSerie.Text matching "Lote: " or "Serie: " exactly, trailing
     ''' space included. Any other label text skips every check below.
     ''' </summary>
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAceptar.Click
+    Private Sub btnAceptar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAceptar.Click
 
 
         If lblLoteSerie.Text = "Lote: " Then
