@@ -181,7 +181,7 @@ Partial Public Class fmSeriesLotes
         Dim Clave As String
         Dim Filtro As String
         If System.IO.File.Exists("My Documents/DATA_PROD.XML") = True Then
-            Dim Custs As DataRow
+            Dim dr As DataRow
             ValidaDiscretos = False
             CargarDatosProd("My Documents/DATA_PROD.XML")
             Try
@@ -190,8 +190,8 @@ Partial Public Class fmSeriesLotes
                 Filtro = "SERIE_LOTE = '" & eLoteSerie.Text.Replace("'", "''") & "' AND CLAVE = '" & eClave.Text.Replace("'", "''") & "'"
                 ' With no matching row, indexing (0) throws. The empty Catch turns that into
                 ' False, so a new serial passes.
-                Custs = Me.DATASET_DATA.Tables("ENTRADA").Select(Filtro)(0)
-                Clave = Custs("CLAVE")
+                dr = Me.DATASET_DATA.Tables("ENTRADA").Select(Filtro)(0)
+                Clave = dr("CLAVE")
                 If Clave = eClave.Text Then
                     MessageBox.Show("Esta serie ya se encuentra registrada, indique otra serie.", "Producción", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
                     ValidaDiscretos = True
