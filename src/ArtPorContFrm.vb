@@ -27,8 +27,8 @@ Public Class ArtPorContFrm
         Me.Close()
     End Sub
     ''' <summary>
-    ''' Closing this form by any route deletes the data file, which discards every entry captured in
-    ''' it.
+    ''' Closing this form by any route deletes My Documents/DATA_PROD1.XML, a file that nothing here
+    ''' writes; the counts in DATA_PROD.XML stay.
     ''' </summary>
     Private Sub ArtPorContFrm_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Closed
         File.Delete(("My Documents/DATA_PROD1.XML"))
