@@ -94,10 +94,10 @@ Partial Public Class RegEntrada
                 End If
                 NEWClave = TextBox1.Text
                 ' Read before Verifica, which can rewrite TextBox2 with the unit factor of an
-                ' alternate code. d1 holds the quantity as entered and Unidades holds it after
-                ' the lookup. A serial-tracked item is refused if either is below 1, or if
-                ' Unidades is not a whole number.
-                Dim d1 As Double = 1 * TextBox2.Text
+                ' alternate code. UnidadesCapturadas holds the quantity as entered and Unidades
+                ' holds it after the lookup. A serial-tracked item is refused if either is below
+                ' 1, or if Unidades is not a whole number.
+                Dim UnidadesCapturadas As Double = 1 * TextBox2.Text
 
                 ' Verifica sets Seguimiento from the matched catalog row, so it has to run
                 ' before any of the tracking branches below.
@@ -110,7 +110,7 @@ Partial Public Class RegEntrada
                     TextBox2.Focus()
                     Me.TextBox2.SelectAll()
 
-                    If Seguimiento = "S" And d1 < 1 Then
+                    If Seguimiento = "S" And UnidadesCapturadas < 1 Then
                         MessageBox.Show("Las unidades deben ser un número entero para artículos con número de serie.", "Producción", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
                         Exit Sub
                     ElseIf Seguimiento = "S" And (Unidades < 1 Or Int(Unidades) <> Unidades) Then
@@ -988,17 +988,17 @@ Partial Public Class RegEntrada
         If e.KeyData = Keys.Enter Then
             If TextBox1.Text <> "" And TextBox2.Text <> "" And Label12.Text = "MODO UNIDADES" Then
                 NEWClave = TextBox1.Text
-                Dim d2 As Double
+                Dim UnidadesCapturadas As Double
                 If gModo = "QR" Then
-                    d2 = 1 * TextBox2.Text
+                    UnidadesCapturadas = 1 * TextBox2.Text
                     gCant = TextBox2.Text
                 Else
-                    d2 = 1 * TextBox2.Text
+                    UnidadesCapturadas = 1 * TextBox2.Text
                 End If
-                ' Runs before the tracking checks because it sets Seguimiento and Unidades. d2
-                ' was read first, so it keeps the quantity as typed.
+                ' Runs before the tracking checks because it sets Seguimiento and Unidades.
+                ' UnidadesCapturadas was read first, so it keeps the quantity as typed.
                 If Not Verifica(NEWClave, ClavePrincipal, Unidades, False) Then Exit Sub
-                If Seguimiento = "S" And d2 < 1 Then
+                If Seguimiento = "S" And UnidadesCapturadas < 1 Then
                     MessageBox.Show("Las unidades deben ser un número entero para artículos con número de serie.", "Producción", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
                     Exit Sub
                 ElseIf Seguimiento = "S" And (Unidades < 1 Or Int(Unidades) <> Unidades) Then
